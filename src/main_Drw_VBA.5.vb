@@ -347,7 +347,7 @@ L0:
 
                 ' With Chk_jiri checked, start and bottom points swap, so trims and lengths are
                 ' measured from the bottom edge.
-                If Form_main.Chk_jiri.CheckState = CheckState.Unchecked Then
+                If Form_main.SwapEndsCheck.CheckState = CheckState.Unchecked Then
 
                     Lin1_Xxi = StartPointX(i)
                     Lin1_Yyi = StartPointY(i)
@@ -609,7 +609,7 @@ L0:
 
                 If i Mod 2 <> j Then
 
-                    If Form_main.Chk_jiri.CheckState = CheckState.Unchecked Then
+                    If Form_main.SwapEndsCheck.CheckState = CheckState.Unchecked Then
 
                         Lin1_Xxi = StartPointX(i)
                         Lin1_Yyi = StartPointY(i)
@@ -813,7 +813,7 @@ L0:
 
                 If i Mod 2 <> j Then
 
-                    If Form_main.Chk_jiri.CheckState = CheckState.Unchecked Then
+                    If Form_main.SwapEndsCheck.CheckState = CheckState.Unchecked Then
 
                         Lin1_Xxi = StartPointX(i)
                         Lin1_Yyi = StartPointY(i)
@@ -1011,7 +1011,7 @@ L0:
                 If i Mod 2 <> j Then
 
 
-                    If Form_main.Chk_jiri.CheckState = CheckState.Unchecked Then
+                    If Form_main.SwapEndsCheck.CheckState = CheckState.Unchecked Then
 
                         Lin1_Xxi = StartPointX(i)
                         Lin1_Yyi = StartPointY(i)

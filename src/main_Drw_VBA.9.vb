@@ -201,7 +201,7 @@ Public Sub TP_GetDistAtPoint()
     Else
         Beep()
         ' The message names the toe line when Chk_jiri is checked, and the crest line otherwise.
-        If Form_main.Chk_jiri.Checked = True Then
+        If Form_main.SwapEndsCheck.Checked = True Then
             Err7_1 = MsgBox("基点と法尻線との交点が見つかりません、データの取得を中断します。" + _
             Chr(13) + "ご迷惑をおかけして申し訳ございません。エラー「7.1」", MsgBoxStyle.Question, "エラーが発生しました")
         Else

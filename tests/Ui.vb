@@ -1,0 +1,62 @@
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' Runs the form tests on one UI thread, where the program's default instances live, and
+''' answers every modal dialog the program opens as a user would: the next answer queued, else OK.
+''' </summary>
+Friend Module Ui
+
+    Private ReadOnly Jobs As New System.Collections.Concurrent.BlockingCollection(Of Action)
+    Private UiThread As Thread
+    Private Closer As System.Windows.Forms.Timer
+
+    ''' <summary>Texts of the dialogs closed so far (title and message).</summary>
+    Public ReadOnly Shown As New List(Of String)
+    ''' <summary>Answers for the coming dialogs, in order.</summary>
+    Public ReadOnly Answers As New Queue(Of DialogResult)
+
+    Public Sub Run(job As Action)
+        SyncLock Jobs
+            If UiThread Is Nothing Then
+                UiThread = New Thread(AddressOf Pump) With {.IsBackground = True}
+                UiThread.SetApartmentState(ApartmentState.STA)
+                UiThread.Start()
+            End If
+        End SyncLock
+        Dim failure As Exception = Nothing
+        Dim done As New ManualResetEventSlim
+        Jobs.Add(Sub()
+                     Try
+                         job()
+                     Catch ex As Exception
+                         failure = ex
+                     End Try
+                     done.Set()
+                 End Sub)
+        If Not done.Wait(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("UI job hung")
+        If failure IsNot Nothing Then Throw New Exception("UI job failed", failure)
+    End Sub
+
+    Private Sub Pump()
+        Closer = New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler Closer.Tick, AddressOf CloseDialogs
+        Closer.Start()
+        For Each job In Jobs.GetConsumingEnumerable()
+            job()
+        Next
+    End Sub
+
+    Private Sub CloseDialogs(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.Modal AndAlso f.Visible Then
+                Dim text = f.Text & ":" & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text))
+                SyncLock Shown
+                    Shown.Add(text)
+                End SyncLock
+                f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+            End If
+        Next
+    End Sub
+
+End Module
