@@ -1,6 +1,10 @@
 Imports System.Threading
 Imports System.Windows.Forms
 
+' The program's default instances, the AutoCAD stand-in's drawing and the console are shared by
+' the whole process, so the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs the form tests on one UI thread, where the program's default instances live, and
 ''' answers every modal dialog the program opens as a user would: the next answer queued, else OK.
@@ -50,7 +54,9 @@ Friend Module Ui
     Private Sub CloseDialogs(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If f.Modal AndAlso f.Visible Then
-                Dim text = f.Text & ":" & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text))
+                ' Mono's message box paints its text itself: it is read from the form's field.
+                Dim field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Dim text = f.Text & ":" & If(field IsNot Nothing, CStr(field.GetValue(f)), String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
                 SyncLock Shown
                     Shown.Add(text)
                 End SyncLock
