@@ -22,13 +22,7 @@ Module Acad_Vba_Tool
         Pt2(0) = x2 : Pt2(1) = y2 : Pt2(2) = 0
 
         AcadLine = GetAutoVBA.Adoc.ModelSpace.AddLine(Pt1, Pt2)
-        With AcadLine
-            If LayName <> "" Then .Layer = LayName
-            If ColorNo <> 0 Then .Color = ColorNo
-            If LTypeName <> "" Then .Linetype = LTypeName
-            If CStr(LWeight) <> "" Then .LineWeight = LWeight
-            .LinetypeScale = LTScale
-        End With
+        Call SetEntityProps(AcadLine, LayName, ColorNo, LTypeName, LWeight, LTScale)
     End Function
 
     '/*******************************************************************************************
@@ -43,13 +37,7 @@ Module Acad_Vba_Tool
         CenPt(0) = cx : CenPt(1) = cy : CenPt(2) = 0
 
         AcadArc = GetAutoVBA.Adoc.ModelSpace.AddArc(CenPt, Radius, StAngle, EdAngle)
-        With AcadArc
-            If LayName <> "" Then .Layer = LayName
-            If ColorNo <> 0 Then .Color = ColorNo
-            If LTypeName <> "" Then .Linetype = LTypeName
-            If CStr(LWeight) <> "" Then .LineWeight = LWeight
-            .LinetypeScale = LTScale
-        End With
+        Call SetEntityProps(AcadArc, LayName, ColorNo, LTypeName, LWeight, LTScale)
     End Function
 
     '/*******************************************************************************************
@@ -73,14 +61,22 @@ Module Acad_Vba_Tool
                                 PlClosed As Boolean, RetFlg As Integer) As Object
 
         LwPlinePlot = GetAutoVBA.Adoc.ModelSpace.AddLightWeightPolyline(PlPoints)
-        With LwPlinePlot
-            .Closed = PlClosed
+        LwPlinePlot.Closed = PlClosed
+        Call SetEntityProps(LwPlinePlot, LayName, ColorNo, LTypeName, LWeight, LTScale)
+    End Function
+
+    '/*******************************************************************************************
+    'Type   : Sub
+    'Name   : SetEntityProps
+    'Data   : 図形の画層・色・線種・線の太さ・線種尺度を設定（""・0 は現在の設定のまま）
+    Private Sub SetEntityProps(Ent As Object, LayName As String, ColorNo As Integer, LTypeName As String, LWeight As Object, LTScale As Double)
+        With Ent
             If LayName <> "" Then .Layer = LayName
             If ColorNo <> 0 Then .Color = ColorNo
             If LTypeName <> "" Then .Linetype = LTypeName
             If CStr(LWeight) <> "" Then .LineWeight = LWeight
             .LinetypeScale = LTScale
         End With
-    End Function
+    End Sub
 
 End Module
