@@ -6,12 +6,6 @@ Public Class DrawTests
 
     Private Const Tol As Double = 0.001
 
-    Friend Shared Function Main() As Form_main
-        Dim f As Form_main = slope_velnenix_REG.My.MyProject.Forms.Form_main
-        If Not f.Visible Then f.Show()
-        Return f
-    End Function
-
     Private Shared Function Lines(ms As Object) As Object()
         Return {ms.AddLine(New Double() {0, 5000, 0}, New Double() {20000, 5000, 0}), ms.AddLine(New Double() {0, 0, 0}, New Double() {20000, 0, 0})}
     End Function
@@ -25,7 +19,7 @@ Public Class DrawTests
         Dim drawn As New List(Of Object)
         Ui.Shown.Clear()
         Ui.Run(Sub()
-                   Dim f = Main()
+                   Dim f = Ui.Main()
                    f.Cmd_syoki.PerformClick()
                    f.Chk_ObjDEL.Checked = False       ' 初期値に戻らない二つ
                    f.SwapEndsCheck.Checked = False
@@ -154,7 +148,7 @@ Public Class DrawTests
     <InlineData("Cmd_siriW", "Cbo_siriW")>
     Public Sub DistanceButtonFillsItsComboAndCancelKeepsIt(button As String, combo As String)
         Ui.Run(Sub()
-                   Dim f = Main()
+                   Dim f = Ui.Main()
                    f.Cmd_syoki.PerformClick()
                    f.Chk_kataW.CheckState = System.Windows.Forms.CheckState.Checked   ' クリックと同じ（Mono は Checked では CheckStateChanged を出さない）
                    f.Chk_siriW.CheckState = System.Windows.Forms.CheckState.Checked

@@ -8,18 +8,11 @@ Public Class StartTests
     ''' <summary>exe の横の slope.ini（My.Application.Info.DirectoryPath）。</summary>
     Private Shared ReadOnly Ini As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Form_main).Assembly.Location), "slope.ini")
 
-    ''' <summary>既定インスタンスを表示する（まだなら Load が走る）。</summary>
-    Private Shared Function Main() As Form_main
-        Dim f As Form_main = slope_velnenix_REG.My.MyProject.Forms.Form_main
-        If Not f.Visible Then f.Show()
-        Return f
-    End Function
-
     ''' <summary>既定インスタンスを捨てて、新しいものを起動する。</summary>
     Private Shared Function Restart() As Form_main
         slope_velnenix_REG.My.MyProject.Forms.Form_main = Nothing
         Ui.Shown.Clear()
-        Return Main()
+        Return Ui.Main()
     End Function
 
     ''' <summary>set_kihon が決める設定: 選ばれたオプション・チェックと、コンボの値。</summary>
@@ -90,7 +83,7 @@ Public Class StartTests
                    End Sub)
             Assert.Contains("A01;keikaku", IO.File.ReadAllLines(Ini))
             Ui.Run(Sub()
-                       Dim f = Main()
+                       Dim f = Ui.Main()
                        Assert.Equal(saved, Settings(f))
                        Assert.True(f.SwapEndsCheck.Checked)
                    End Sub)
@@ -102,7 +95,7 @@ Public Class StartTests
     <Fact>
     Public Sub Reset_BringsDefaultsBackWhenAnsweredOK()
         Ui.Run(Sub()
-                   Dim f = Main()
+                   Dim f = Ui.Main()
                    f.Opt_keba1.Checked = True
                    f.Opt_hiritu.Checked = True
                    f.Cbo_pit.Text = "30"
@@ -119,7 +112,7 @@ Public Class StartTests
     <Fact>
     Public Sub ProductInformation_ShowsVersionAndTrial()
         Ui.Run(Sub()
-                   Dim f = Main()
+                   Dim f = Ui.Main()
                    f.Cmd_Part.PerformClick()
                    Dim d = slope_velnenix_REG.My.MyProject.Forms.Dialog1
                    Try

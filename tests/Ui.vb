@@ -20,6 +20,13 @@ Friend Module Ui
     ''' <summary>Answers for the coming dialogs, in order.</summary>
     Public ReadOnly Answers As New Queue(Of DialogResult)
 
+    ''' <summary>The program's default Form_main, shown (its Load runs the first time), as the program starts it.</summary>
+    Public Function Main() As slope_velnenix_REG.Form_main
+        Dim f As slope_velnenix_REG.Form_main = slope_velnenix_REG.My.MyProject.Forms.Form_main
+        If Not f.Visible Then f.Show()
+        Return f
+    End Function
+
     Public Sub Run(job As Action)
         SyncLock Jobs
             If UiThread Is Nothing Then
