@@ -13,7 +13,7 @@ Public Class Dialog1
         End If
 
         File.regGetDay()
-        Dim tday4 As Date = Date.Parse(File.regDayname).AddDays(15)     '使用開始日＋試用期間
+        Dim tday4 As Date = Date.Parse(File.regDayname).AddDays(File.telm)     '使用開始日＋試用期間
         If tday4 > Date.Today Then
             Lbl_Regist.Text = "試用版です。試用期限は「" & tday4.ToShortDateString & "」です。"
         Else

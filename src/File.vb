@@ -14,6 +14,7 @@ Module File
     Public keyday As String = "fxqsm"               '←適当に作ったキー名
     Private regDayTyp As Integer                    'レジストリタイプ（使用開始日付）
     Public regDayname As String                     'レジストリデータ（使用開始日付）
+    Public Const telm As Integer = 15               '試用期間
 
     '*-----------------------------------------------------------------------------
     '*　【関数名】   : Sub regGetM()
@@ -144,8 +145,6 @@ Module File
 
             '登録期間を読み込み
             regGetDay()
-
-            Dim telm As Integer = 15     '試用期間
 
             If regDayTyp <> 1 Then
 
