@@ -132,12 +132,12 @@ Partial Friend Class Form_main
 
 	Private Sub Combo_Ti_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo_Ti.SelectedValueChanged
 		' Val reads only the leading number and gives 0 for empty text, and CInt rounds half to
-		' even, so "12.5" gives 12; a value beyond Integer range makes CInt throw.
-		SleepMilliseconds = CInt(Val(Combo_Ti.Text))
+		' even, so "12.5" gives 12; a value beyond Integer range is held at Integer.MaxValue.
+		SleepMilliseconds = CInt(Math.Min(Val(Combo_Ti.Text), Integer.MaxValue))
 	End Sub
 
 	Private Sub Combo_Ti_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo_Ti.TextChanged
-		SleepMilliseconds = CInt(Val(Combo_Ti.Text))
+		SleepMilliseconds = CInt(Math.Min(Val(Combo_Ti.Text), Integer.MaxValue))
 	End Sub
 
 	Private Sub Combo_Ti_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo_Ti.Leave

@@ -350,9 +350,9 @@ next_Renamed:
         If IFILES = "False" Then
             Exit Sub
         End If
-        ' From here on a failure jumps to next_Renamed instead of Err_Renamed, so the file is
-        ' closed without any message and holds only the lines written before the failure.
-        On Error GoTo next_Renamed
+        ' From here on a failure still jumps to Err_Renamed, which shows the message and closes
+        ' the file; the file then holds only the lines written before the failure.
+        On Error GoTo Err_Renamed
 
         ' Writes one "key;value" line per option, e.g. "A11;1" or "A31;" followed by the combo box
         ' text. File number 1 must not already be open elsewhere, or FileOpen fails and
@@ -446,8 +446,7 @@ next_Renamed:
         PrintLine(1, "A43;" & Cbo_siriW.Text)
         ' A44 is written here, but set_ini has no branch for it.
         PrintLine(1, "A44;" & Combo_Ti.Text)
-' Reached both after the last line is written and after a write failure, so the file is closed in
-' both cases.
+' Reached after the last line is written.
 next_Renamed:
         FileClose(1)
         IFILES = ""
@@ -458,5 +457,10 @@ Err_Renamed:
         ' Only an OK button is shown, so setErr1 becomes the OK result. Nonzero means this message
         ' was shown.
         setErr1 = CShort(MsgBox("予期せぬエラーが発生しました、データ保存を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「setErr1」", MsgBoxStyle.Question, "エラーが発生しました"))
+        ' The file is closed after the message. After a failed write the first close fails as well
+        ' and only a second one releases the file, so errors are passed over from here on.
+        On Error GoTo -1
+        On Error Resume Next
+        FileClose(1) : FileClose(1)
     End Sub
 End Class

@@ -290,11 +290,13 @@ Partial Friend Class Form_main
                 words = Split(words, ";")(1)
                 Combo_Ti.Text = words
                 ' Val reads only the leading number: "250" gives 250, "250ms" gives 250, and "abc"
-                ' or "" gives 0. Combo_Ti still shows the raw text.
-                SleepMilliseconds = Val(words)
+                ' or "" gives 0, and a value beyond Integer range is held at Integer.MaxValue.
+                ' Combo_Ti still shows the raw text.
+                SleepMilliseconds = Math.Min(Val(words), Integer.MaxValue)
             End If
         End While
-        ' Reached only on a full read. The error path goes straight to err_Renamed.
+        ' Reached only on a full read. The error path goes straight to err_Renamed, which closes
+        ' the file after its message.
         tsOpen.Close()
         fsoOpen = Nothing
         tsOpen = Nothing
@@ -306,6 +308,7 @@ err_Renamed:
         ' The message is shown with the Question style and only an OK button, so setErr2 receives
         ' the OK result. Chr(13) breaks the message onto two lines.
         Beep() : setErr2 = MsgBox("予期せぬエラーが発生しました、データ読込みを中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「setErr2」", MsgBoxStyle.Question, "エラーが発生しました")
+        If tsOpen IsNot Nothing Then tsOpen.Close()
     End Sub
 
 

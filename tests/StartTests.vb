@@ -92,6 +92,39 @@ Public Class StartTests
         End Try
     End Sub
 
+    ' DATA SAVE / DATA LOAD: 保存したファイルを読むと設定が戻る（作図待機時間は Integer を超えても
+    ' 最大値で入る）。書けない場所（/proc）への保存はメッセージで知らせる
+    <Fact>
+    Public Sub SaveAndLoad_BringSettingsBackAndAFailedSaveIsReported()
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".velnenix")
+        Try
+            Ui.Run(Sub()
+                       Dim f = Restart()
+                       f.Opt_keba2.Checked = True
+                       f.Cbo_TPH.Text = "800"
+                       f.Combo_Ti.Text = "99999999999"
+                       Dim saved = Settings(f)
+                       Ui.Paths.Enqueue(path)
+                       f.Cmd_Save.PerformClick()
+                       f.Cmd_syoki.PerformClick()
+                       Assert.Equal(Defaults, Settings(f))
+                       Ui.Shown.Clear()
+                       Ui.Paths.Enqueue(path)
+                       f.Cmd_Load.PerformClick()
+                       Assert.DoesNotContain(Ui.Shown, Function(m) m.Contains("中断"))
+                       Assert.Equal(saved, Settings(f))
+                       Assert.Equal(Integer.MaxValue, main_Drw_VBA.SleepMilliseconds)
+                       Ui.Shown.Clear()
+                       Ui.Paths.Enqueue("/proc/" & IO.Path.GetFileName(path))
+                       f.Cmd_Save.PerformClick()
+                       Assert.Contains(Ui.Shown, Function(m) m.Contains("データ保存を中断します"))
+                   End Sub)
+        Finally
+            IO.File.Delete(path)
+            Clean()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Reset_BringsDefaultsBackWhenAnsweredOK()
         Ui.Run(Sub()

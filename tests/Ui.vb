@@ -19,6 +19,8 @@ Friend Module Ui
     Public ReadOnly Shown As New List(Of String)
     ''' <summary>Answers for the coming dialogs, in order.</summary>
     Public ReadOnly Answers As New Queue(Of DialogResult)
+    ''' <summary>Paths to type into the coming file dialogs, whose Save or Open button is then pressed.</summary>
+    Public ReadOnly Paths As New Queue(Of String)
 
     ''' <summary>The program's default Form_main, shown (its Load runs the first time), as the program starts it.</summary>
     Public Function Main() As slope_velnenix_REG.Form_main
@@ -67,7 +69,14 @@ Friend Module Ui
                 SyncLock Shown
                     Shown.Add(text)
                 End SyncLock
-                f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+                If f.GetType().Name = "DialogForm" AndAlso Paths.Count > 0 Then
+                    ' Mono's file dialog: the file name box is its one editable combo box.
+                    f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Paths.Dequeue()
+                    ' Pressed after this tick, so that a message the dialog opens is answered too.
+                    f.BeginInvoke(New Action(AddressOf f.AcceptButton.PerformClick))
+                Else
+                    f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+                End If
             End If
         Next
     End Sub
