@@ -99,8 +99,10 @@ Partial Module main_Drw_VBA
                     ptxLast = ptB(0)
                     ptyLast = ptB(1)
                     ' GetBulge(i) belongs to the segment starting at vertex i, so the closing
-                    ' segment uses the last vertex's bulge.
+                    ' segment uses the last vertex's bulge. A normal along negative Z mirrors the
+                    ' vertices into world coordinates, so the arc turns the other way there.
                     bulge = PolyObj.GetBulge(i)
+                    If PolyObj.Normal()(2) < 0 Then bulge = -bulge
                     If bulge <> 0 Then
                         R = coord.Arc_CV_R(bulge, pt_x, pt_y, ptxLast, ptyLast)
                         D = coord.Arc_dist(R, pt_x, pt_y, ptxLast, ptyLast, bulge)

@@ -42,11 +42,12 @@ Partial Module main_Drw_VBA
             TPcnt = 0 : TPcnt_Pr = 0
             ' KiterN_cnt is half of Cbo_TPB. It is the step of the first pass and, when above 1,
             ' also the length KjustRep. Example: "6" gives step 3 and KjustRep 3, while "1" gives
-            ' step 0.5 and KjustRep 1.
+            ' step 0.5 and KjustRep 1. An empty or zero box gives step 1, so the search still moves.
             KiterN_Step = Val(Form_main.Cbo_BWritu.Text)
             KiterN_cnt = Val(Form_main.Cbo_TPB.Text)
             KiterN_cnt = KiterN_cnt / 2
             If KiterN_cnt <= 1 Then KjustRep = 1 Else KjustRep = KiterN_cnt
+            If KiterN_cnt <= 0 Then KiterN_cnt = KjustRep
 
             ' 最初の打ち込みのバルクだけは2回回す必要がある。まずは交点を始める位置を特定する
             TPLiip = BaseL   ' K側が最初の仮交点を求めるためにうごく幅

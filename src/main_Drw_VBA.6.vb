@@ -229,7 +229,9 @@ Partial Module main_Drw_VBA
                             PT_Arc_A2 = coord.line_Angl(PT_Arc_X, PT_Arc_Y, PT_view3, PT_view4)
                             PT_Arc_A1 = coord.line_Angl(PT_Arc_X, PT_Arc_Y, PT_view1, PT_view2)
                         End If
-                        Call Acad_Vba_Tool.AcadArc(PT_Arc_X, PT_Arc_Y, PT_table_x_h, PT_Arc_A2 * Math.PI / 180, PT_Arc_A1 * Math.PI / 180, Layer_No, ColorNo, LType_No, Name_text, TextHight, 0)
+                        ' A zero height (an empty box, or two rows at one point) would give an
+                        ' infinite or NaN radius, so no arc is drawn then.
+                        If PT_table_h > 0 Then Call Acad_Vba_Tool.AcadArc(PT_Arc_X, PT_Arc_Y, PT_table_x_h, PT_Arc_A2 * Math.PI / 180, PT_Arc_A1 * Math.PI / 180, Layer_No, ColorNo, LType_No, Name_text, TextHight, 0)
                     End If
                     Call Acad_Vba_Tool.AcadLine(PT_view3, PT_view4, LW_view7, LW_view8, Layer_No, ColorNo, LType_No, Name_text, TextHight, 0)
 

@@ -112,6 +112,13 @@ Public Class DrawTests
         Assert.Equal(14, d.Count)
         AssertLine(1500, 5000, 1500, 3000, d(1))
         AssertLine(3000, 5000, 3000, 0, d(2))
+        ' 記号幅が空: 法尻の始まる x 10000 までは法線が法尻に届かないが、探索は進む
+        d = Draw(Sub(f)
+                     f.Opt_keikaku.Checked = True
+                     f.Opt_hiritu.Checked = True
+                     f.Cbo_TPB.Text = ""
+                 End Sub, Function(ms) New Object() {ms.AddLine(New Double() {0, 5000, 0}, New Double() {20000, 5000, 0}), ms.AddLine(New Double() {10000, 0, 0}, New Double() {20000, 0, 0})})
+        AssertLine(10000, 5000, 10000, 0, d(0))
     End Sub
 
     ' 崩土: 各行の線と、次の行までの円弧（高さ TPH 500 は弦の半分で頭打ち）。最後の行の後に円弧はない
@@ -124,6 +131,13 @@ Public Class DrawTests
         AssertLine(1000, 5000, 1000, 0, lns(1))
         AssertPoint(500, 5000, arcs(0).Center)
         Assert.Equal(500, arcs(0).Radius, Tol)
+        ' 高さが空（0）: 半径が無限大になる円弧は描かない
+        d = Draw(Sub(f)
+                     f.Opt_Houdo1.Checked = True
+                     f.Cbo_TPH.Text = ""
+                 End Sub)
+        Assert.Equal(21, OfType(d, "AcDbLine").Count)
+        Assert.Empty(OfType(d, "AcDbArc"))
     End Sub
 
     ' 境界作成: 法肩・法尻の頂点を点で指定（空行で終わり）、それぞれポリラインになって作図される
@@ -262,11 +276,23 @@ Public Class DrawTests
         AssertPoint(1000, 5200, OfType(swapped, "AcDbBlockReference")(0).InsertionPoint)
     End Sub
 
-    ' 円弧の法肩・法尻（中心 (0,0)、半径 20000 と 25000 の四分円）: 行は中心を通る放射方向
-    <Fact>
-    Public Sub ArcCrestGivesRadialRows()
+    ' 円弧の法肩・法尻（中心 (0,0)、半径 20000 と 25000 の四分円）: 行は中心を通る放射方向。
+    ' 法肩は円弧と、法線が -Z のポリライン（OCS では x が反転し、バルジは負）の二通り
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub ArcCrestGivesRadialRows(mirroredPolyline As Boolean)
         Dim d = Draw(Sub(f)
-                     End Sub, Function(ms) New Object() {ms.AddArc(New Double() {0, 0, 0}, 20000.0, 0.0, Math.PI / 2), ms.AddArc(New Double() {0, 0, 0}, 25000.0, 0.0, Math.PI / 2)})
+                     End Sub, Function(ms)
+                                  Dim crest As Object = ms.AddArc(New Double() {0, 0, 0}, 20000.0, 0.0, Math.PI / 2)
+                                  If mirroredPolyline Then
+                                      crest.Delete()
+                                      crest = ms.AddLightWeightPolyline(New Double() {-20000, 0, 0, 20000})
+                                      crest.Normal = New Double() {0, 0, -1}
+                                      CType(crest.GetType().GetField("Bulges", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(crest), Double())(0) = -Math.Tan(Math.PI / 8)
+                                  End If
+                                  Return New Object() {crest, ms.AddArc(New Double() {0, 0, 0}, 25000.0, 0.0, Math.PI / 2)}
+                              End Function)
         Dim lns = OfType(d, "AcDbLine")
         Assert.Equal(16, lns.Count)
         Assert.All(lns, Sub(ln)
