@@ -786,7 +786,7 @@ Partial Friend Class Form_main
     Private Sub Cbo_HWritu_Leave(eventSender As Object, eventArgs As EventArgs) Handles Cbo_HWritu.Leave
         'コンボボックスにフォーカスがないときに
         '「0.01～1.0」は適切か？
-        If IsNumeric(Cbo_HWritu.Text) AndAlso (Cbo_HWritu.Text > 1.0 Or Cbo_HWritu.Text < 0.0) Then
+        If IsNumeric(Cbo_HWritu.Text) AndAlso (Cbo_HWritu.Text > 1.0 Or Cbo_HWritu.Text < 0.01) Then
             VB.Beep()
             MsgBox("「0.01～1.0」の適切な値を入力してください", MsgBoxStyle.Question, "Auto_法面")
             Exit Sub
@@ -808,7 +808,7 @@ Partial Friend Class Form_main
     Private Sub Cbo_BWritu_Leave(eventSender As Object, eventArgs As EventArgs) Handles Cbo_BWritu.Leave
         'コンボボックスにフォーカスがないときに
         '「0.01～2.0」は適切か？
-        If IsNumeric(Cbo_BWritu.Text) AndAlso (Cbo_BWritu.Text > 2.0 Or Cbo_BWritu.Text < 0.0) Then
+        If IsNumeric(Cbo_BWritu.Text) AndAlso (Cbo_BWritu.Text > 2.0 Or Cbo_BWritu.Text < 0.01) Then
             VB.Beep()
             MsgBox("「0.01～2.0」の適切な値を入力してください", MsgBoxStyle.Question, "Auto_法面")
             Exit Sub

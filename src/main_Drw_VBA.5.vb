@@ -25,7 +25,7 @@ Partial Module main_Drw_VBA
             hanni(i + 9) = Chr(i + 64)
         Next i
         For i = 1 To kazu
-            pChar = pChar & hanni(Rnd() * 16)
+            pChar = pChar & hanni(Int(Rnd() * 16))
         Next i
 
     End Sub
