@@ -319,6 +319,7 @@ Err_Renamed:
         ' Only an OK button is shown, so the stored value is always the OK result. A nonzero
         ' setErr2 after the call means this message was shown.
         setErr2 = CShort(MsgBox("予期せぬエラーが発生しました、データ読込みを中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「setErr2」", MsgBoxStyle.Question, "エラーが発生しました"))
+        If buf1 IsNot Nothing Then buf1.Close()
 next_Renamed:
     End Sub
     ' ------------------------------------------------------------------------------------------------------------------------
