@@ -284,12 +284,13 @@ Public Class DrawTests
     Public Sub ArcCrestGivesRadialRows(mirroredPolyline As Boolean)
         Dim d = Draw(Sub(f)
                      End Sub, Function(ms)
-                                  Dim crest As Object = ms.AddArc(New Double() {0, 0, 0}, 20000.0, 0.0, Math.PI / 2)
+                                  Dim crest As Object
                                   If mirroredPolyline Then
-                                      crest.Delete()
                                       crest = ms.AddLightWeightPolyline(New Double() {-20000, 0, 0, 20000})
                                       crest.Normal = New Double() {0, 0, -1}
                                       CType(crest.GetType().GetField("Bulges", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(crest), Double())(0) = -Math.Tan(Math.PI / 8)
+                                  Else
+                                      crest = ms.AddArc(New Double() {0, 0, 0}, 20000.0, 0.0, Math.PI / 2)
                                   End If
                                   Return New Object() {crest, ms.AddArc(New Double() {0, 0, 0}, 25000.0, 0.0, Math.PI / 2)}
                               End Function)
