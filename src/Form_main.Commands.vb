@@ -109,7 +109,6 @@ Partial Friend Class Form_main
 		' Cancel is written back only for UserClosing, so other close reasons, such as
 		' Application.Exit, close without a prompt.
 		Dim Cancel As Boolean = eventArgs.Cancel
-		Dim UnloadMode As CloseReason = eventArgs.CloseReason
 		''最後にディスポーズ
 		Call ACAD_Kaiho(True)
 		If eventArgs.CloseReason = CloseReason.UserClosing Then
@@ -176,9 +175,6 @@ Partial Friend Class Form_main
 		Dim Ten1 As Object = Nothing
 		Dim Ten2 As Object = Nothing
 		Dim UnitV(,) As Double = MyGetWcsMatrix() 'カレントUCSを逆に返す
-
-		Dim Ten1_4(2) As Double
-		Dim Ten2_4(2) As Double
 
 		Dim enObject As Object = Nothing
 

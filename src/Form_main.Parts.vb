@@ -771,8 +771,6 @@ Partial Friend Class Form_main
     End Sub
     Private Sub Cbo_HWritu_KeyUp(eventSender As Object, eventArgs As KeyEventArgs) Handles Cbo_HWritu.KeyUp
         'コンボボックスにて直接入力時の規制
-        Dim KeyCode As Short = eventArgs.KeyCode
-        Dim Shift As Short = eventArgs.KeyData \ &H10000
         '「0.01～1.0」は適切か？
         If IsNumeric(Cbo_HWritu.Text) AndAlso (Cbo_HWritu.Text > 1.0 Or Cbo_HWritu.Text < 0.0) Then
             VB.Beep()
@@ -795,8 +793,6 @@ Partial Friend Class Form_main
     End Sub
     Private Sub Cbo_BWritu_KeyUp(eventSender As Object, eventArgs As KeyEventArgs) Handles Cbo_BWritu.KeyUp
         'コンボボックスにて直接入力時の規制
-        Dim KeyCode As Short = eventArgs.KeyCode
-        Dim Shift As Short = eventArgs.KeyData \ &H10000
         '「0.01～2.0」は適切か？
         If IsNumeric(Cbo_BWritu.Text) AndAlso (Cbo_BWritu.Text > 2.0 Or Cbo_BWritu.Text < 0.0) Then
             VB.Beep()

@@ -106,27 +106,27 @@ Public Sub TP_GetDistAtPoint()
                 ' otherwise). The other end's angle, Angl_1, is then the span a candidate must
                 ' fall within.
                 pangl = System.Math.Round(coord.line_Angl(Arc_O_X, Arc_O_Y, TPPtX, TPPtY) * π / 180, 8, MidpointRounding.AwayFromZero)
-                zz_rot_X = CDbl(coord.ChgAxis(TPPt2X, TPPt2Y, Arc_O_X, Arc_O_Y, pangl, 1))
-                zz_rot_Y = CDbl(coord.ChgAxis(TPPt2X, TPPt2Y, Arc_O_X, Arc_O_Y, pangl, 2))
+                zz_rot_X = coord.ChgAxis(TPPt2X, TPPt2Y, Arc_O_X, Arc_O_Y, pangl, 1)
+                zz_rot_Y = coord.ChgAxis(TPPt2X, TPPt2Y, Arc_O_X, Arc_O_Y, pangl, 2)
             Else
                 pangl = System.Math.Round(coord.line_Angl(Arc_O_X, Arc_O_Y, TPPt2X, TPPt2Y) * π / 180, 8, MidpointRounding.AwayFromZero)
-                zz_rot_X = CDbl(coord.ChgAxis(TPPtX, TPPtY, Arc_O_X, Arc_O_Y, pangl, 1))
-                zz_rot_Y = CDbl(coord.ChgAxis(TPPtX, TPPtY, Arc_O_X, Arc_O_Y, pangl, 2))
+                zz_rot_X = coord.ChgAxis(TPPtX, TPPtY, Arc_O_X, Arc_O_Y, pangl, 1)
+                zz_rot_Y = coord.ChgAxis(TPPtX, TPPtY, Arc_O_X, Arc_O_Y, pangl, 2)
             End If
             Angl_1 = System.Math.Round(coord.line_Angl(0, 0, zz_rot_X, zz_rot_Y) * π / 180, 8, MidpointRounding.AwayFromZero)
             ' A zero span is read as a full turn.
             If Angl_1 = 0 Then Angl_1 = End_ang
             '交点１の軸変換
-            Dim CV_PT_P1_Xr As Double = CDbl(coord.ChgAxis(PL_PT_P2_X, PL_PT_P2_Y, Arc_O_X, Arc_O_Y, pangl, 1))
-            Dim CV_PT_P1_Yr As Double = CDbl(coord.ChgAxis(PL_PT_P2_X, PL_PT_P2_Y, Arc_O_X, Arc_O_Y, pangl, 2))
+            Dim CV_PT_P1_Xr As Double = coord.ChgAxis(PL_PT_P2_X, PL_PT_P2_Y, Arc_O_X, Arc_O_Y, pangl, 1)
+            Dim CV_PT_P1_Yr As Double = coord.ChgAxis(PL_PT_P2_X, PL_PT_P2_Y, Arc_O_X, Arc_O_Y, pangl, 2)
             Angl_2 = System.Math.Round(coord.line_Angl(0, 0, CV_PT_P1_Xr, CV_PT_P1_Yr) * π / 180, 8, MidpointRounding.AwayFromZero)
             ' Angles are rounded to 8 places. Values within Chk of 0 or of the full turn are
             ' snapped to 0, so they count as the arc's starting end.
             If Angl_2 < Chk Then Angl_2 = 0
             If Math.Abs(Angl_2 - End_ang) < Chk Then Angl_2 = 0
             '交点２の軸変換
-            Dim CV_PT_P2_Xr As Double = CDbl(coord.ChgAxis(lByyPt_X, lByyPt_Y, Arc_O_X, Arc_O_Y, pangl, 1))
-            Dim CV_PT_P2_Yr As Double = CDbl(coord.ChgAxis(lByyPt_X, lByyPt_Y, Arc_O_X, Arc_O_Y, pangl, 2))
+            Dim CV_PT_P2_Xr As Double = coord.ChgAxis(lByyPt_X, lByyPt_Y, Arc_O_X, Arc_O_Y, pangl, 1)
+            Dim CV_PT_P2_Yr As Double = coord.ChgAxis(lByyPt_X, lByyPt_Y, Arc_O_X, Arc_O_Y, pangl, 2)
             zz_rot_p2 = System.Math.Round(coord.line_Angl(0, 0, CV_PT_P2_Xr, CV_PT_P2_Yr) * π / 180, 8, MidpointRounding.AwayFromZero)
             If zz_rot_p2 < Chk Then zz_rot_p2 = 0
             If Math.Abs(zz_rot_p2 - End_ang) < Chk Then zz_rot_p2 = 0
@@ -274,7 +274,7 @@ Public Sub Plan_TPcal2_mai()
         
         Dim RR As Double
         If TpPointTypeList.Item(i) = "ARC" Then
-            RR = CDbl(TpPointDistanceList.Item(i))
+            RR = TpPointDistanceList.Item(i)
             Dim O As Double
             Dim DD_ As Double '円弧の弦原点からの距離
             Dim Arc_Dir As Int32 '弦上の空間移動方向

@@ -4,10 +4,6 @@ Partial Module main_Drw_VBA
     'ポリラインの構成データ
 
     Sub obj_ENTITIES_houdo1_VBA()
-        Dim PT1(2) As Double
-        Dim PT2(2) As Double
-        Dim PT3(2) As Double
-
         Dim flg As Integer, Lst_cou As Integer
 
         Dim PTyi As Double, PTxi As Double

@@ -2,8 +2,8 @@ Partial Module main_Drw_VBA
 
     Public Sub TopOrLow_length_VBA(PolyObj, WcsMatrix, TopOrLow)
 
-        Dim i As Integer, T_coordStr As String
-        Dim pt_x As Double, pt_y As Double, pt_a As Double
+        Dim i As Integer
+        Dim pt_x As Double, pt_y As Double
         Dim ptxLast As Double, ptyLast As Double, bulge As Double
         Dim R As Double, D As Double
         Dim ptA(2) As Double, ptB(2) As Double
@@ -236,10 +236,10 @@ Partial Module main_Drw_VBA
     ''' polyline path above.
     ''' </summary>
     Public Sub low_length()
-        Dim I As Integer, Xn As Double, Yn As Double
+        Dim I As Integer
         Dim D As Double, Bulge As Double, R As Double
-        Dim ptA(1) As Double, T_coordStr As String, pt_x As Double, pt_y As Double
-        Dim ptxLast As Double, ptyLast As Double, pt_a As Double
+        Dim pt_x As Double, pt_y As Double
+        Dim ptxLast As Double, ptyLast As Double
 
         Err5 = 0
         On Error GoTo Error_
@@ -301,12 +301,8 @@ Error_:
         Dim i As Integer, ii As Integer
         Dim X1 As Double, Y1 As Double, X2 As Double, Y2 As Double, bulge As Double, R As Double, D As Double
         Dim SumL1 As Double, SumL2 As Double, halfBW As Double, Bunp As Double
-        Dim XnEnd As Double, YnEnd As Double, Xn As Double, Yn As Double
-        Dim ptA(2) As Double, ptB(2) As Double, pt_x As Double, pt_y As Double, pt_a As Double
-        Dim ptCal(1) As Double, ptCalEnd(1) As Double, h_Cnt As Double
-        Dim T_coordStr As String, ptxLast As Double, ptyLast As Double
-        Dim TPXn_a As Double, TPYn_a As Double, TPIndexn As Integer
-        Dim ptxLast2 As Double, ptyLast2 As Double, Dire As Double, Tn As Double
+        Dim pt_a As Double
+        Dim Dire As Double
 
         ' This runs outside the Try, so a failure here is not reported through Err6.
         MyGetWcsMatrix()

@@ -267,10 +267,6 @@ L0:
         Dim Lin1_Xin, Lin1_Yin As Double
         Dim Lin1_Xou, Lin1_You As Double
 
-        Dim ZZP(0 To 2) As Double
-        Dim zPtL1(0 To 2) As Double
-        Dim zPtL2(0 To 2) As Double
-
         Dim wordLAY As String
 
         Dim TPHaba_Bs As Double
@@ -473,12 +469,9 @@ L0:
         Dim Lin1_Xou, Lin1_You As Double
         Dim Lin1_Zou As Double
         Dim Lin2_Xou, Lin2_You As Double
-        Dim Lin2_Zou As Double
-        Dim Lin3_Xou, Lin3_You, Lin3_Zou As Double
+        Dim Lin3_Xou, Lin3_You As Double
 
         Dim ZZP(0 To 2) As Double
-        Dim zPtL1(0 To 2) As Double
-        Dim zPtL2(0 To 2) As Double
 
         Dim wordLAY, wordITU As String
 
@@ -507,8 +500,6 @@ L0:
         Dim zScale As Double = 1
 
         Lin1_Zou = 0
-        Lin2_Zou = 0
-        Lin3_Zou = 0
 
         If Form_main.Chk_kataW.CheckState = CheckState.Checked Then
 
@@ -708,14 +699,6 @@ L0:
                         ' along the slope.
                         If TPHaba_Bs > (TPHaba + siri_kizyun_nag) Then
 
-                            zPtL1(0) = Lin3_Xou
-                            zPtL1(1) = Lin3_You
-                            zPtL1(2) = Lin3_Zou
-
-                            zPtL2(0) = Lin2_Xou
-                            zPtL2(1) = Lin2_You
-                            zPtL2(2) = Lin2_Zou
-
                             Acad_Vba_Tool.AcadLine(Lin3_Xou, Lin3_You, Lin2_Xou, Lin2_You, zLayNa, zColor, zLType, zLwei, zScale, 0)
                         End If
 
@@ -766,8 +749,6 @@ L0:
         Dim zScale As Double = 1
 
         Dim zptLine(0 To 3) As Double
-        Dim zPtL1(0 To 2) As Double
-        Dim zPtL2(0 To 2) As Double
 
         If Form_main.Chk_kataW.CheckState = CheckState.Checked Then
 
@@ -917,8 +898,6 @@ L0:
         Dim Lin3_Zou As Double
 
         Dim ZZP(0 To 2) As Double
-        Dim zPtL1(0 To 2) As Double
-        Dim zPtL2(0 To 2) As Double
 
         Dim wordLAY As String
 

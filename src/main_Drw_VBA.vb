@@ -135,7 +135,7 @@ Partial Module main_Drw_VBA
         On Error GoTo error_handler
         ' Sized to the whole file's line count so the section always fits, then trimmed once the
         ' section end is known.
-        ReDim Lst_Top(0 To CInt(UBound(IO.File.ReadAllLines(DXFout_name, Enc))))
+        ReDim Lst_Top(0 To UBound(IO.File.ReadAllLines(DXFout_name, Enc)))
 
         Dim file As String = DXFout_name
         Dim fso = CreateObject("Scripting.FileSystemObject")
@@ -156,15 +156,15 @@ Partial Module main_Drw_VBA
 
         Do Until objFile.AtEndOfStream()
             data = objFile.readLine
-            Lst_Top(CInt(TopCnt)) = data
-            TopCnt = CInt(TopCnt) + 1
+            Lst_Top(TopCnt) = data
+            TopCnt = TopCnt + 1
             If Left(data, 6) = "ENDSEC" Then
                 Exit Do
             End If
         Loop
 
         ' TopCnt becomes the index of the ENDSEC line, which is kept as the last element.
-        TopCnt = CInt(TopCnt) - 1
+        TopCnt = TopCnt - 1
 
         ReDim Preserve Lst_Top(0 To TopCnt)
 
@@ -173,8 +173,8 @@ Partial Module main_Drw_VBA
 
         ' Even indices hold group codes and odd ones hold their values. Codes are trimmed because
         ' they may carry padding spaces.
-        For i = 0 To CInt(TopCnt)
-            If Not CInt(i Mod 2) = 1 Then
+        For i = 0 To TopCnt
+            If Not i Mod 2 = 1 Then
                 If Trim(Lst_Top(i)) = "0" Then
                     ' LINETYPE is the value after the first code 0. It stays empty if the section
                     ' has no code 0.
@@ -205,7 +205,7 @@ error_handler:
         Err2 = Nothing
         On Error GoTo error_handler
 
-        ReDim Lst_Low(0 To CInt(UBound(IO.File.ReadAllLines(DXFout_name, Enc))))
+        ReDim Lst_Low(0 To UBound(IO.File.ReadAllLines(DXFout_name, Enc)))
 
         ' Cleared so that calling this again does not append to data from an earlier file.
         Lst_ENTITIE.Clear()
@@ -230,14 +230,14 @@ error_handler:
 
         Do Until objFile.AtEndOfStream()
             data = objFile.readLine
-            Lst_Low(CInt(LowCnt)) = data
-            LowCnt = CInt(LowCnt) + 1
+            Lst_Low(LowCnt) = data
+            LowCnt = LowCnt + 1
             If Left(data, 6) = "ENDSEC" Then
                 Exit Do
             End If
         Loop
 
-        LowCnt = CInt(LowCnt) - 1
+        LowCnt = LowCnt - 1
 
         ReDim Preserve Lst_Low(0 To LowCnt)
 
@@ -253,8 +253,8 @@ error_handler:
         objFile.Close()
         objFile = Nothing
 
-        For i = 0 To CInt(LowCnt)
-            If Not CInt(i Mod 2) = 1 Then
+        For i = 0 To LowCnt
+            If Not i Mod 2 = 1 Then
                 If Trim(Lst_Low(i)) = "0" Then
                     LINETYPE = Trim(Lst_Low(i + 1))
                     Exit Sub
@@ -282,17 +282,17 @@ error_handler:
         Dim i As Integer
         Err3 = Nothing
         On Error GoTo error_handler
-        ReDim Lst_TopData(0 To CInt(TopCnt))
+        ReDim Lst_TopData(0 To TopCnt)
         TopDataCnt = 0
 
         ' Index 1 is the value after the first group code, which is the entity name.
         objTYPE = Lst_Top(1)
 
         ' If no code 10 is found, SkipData stays 0 and copying starts at the first line.
-        For i = 1 To CInt(TopCnt)
-            If Not CInt(i Mod 2) = 1 Then
+        For i = 1 To TopCnt
+            If Not i Mod 2 = 1 Then
                 If Trim(Lst_Top(i)) = "10" Then
-                    SkipData = CInt(i)
+                    SkipData = i
                     Exit For
                 End If
             End If
@@ -301,8 +301,8 @@ error_handler:
         ' Stops two lines short to drop the closing "0"/"ENDSEC" pair. For example, with {0, LINE,
         ' 8, layer, 10, x, 20, y, 0, ENDSEC}, TopCnt is 9 and SkipData is 4. Indices 4 to 7 are
         ' copied, and TopDataCnt ends at 3.
-        For i = CInt(SkipData) To CInt(TopCnt) - 2
-            Lst_TopData(TopDataCnt) = Lst_Top(CInt(i))
+        For i = SkipData To TopCnt - 2
+            Lst_TopData(TopDataCnt) = Lst_Top(i)
             TopDataCnt = TopDataCnt + 1
         Next
 
@@ -326,22 +326,22 @@ error_handler:
         Dim i As Integer
         Err3 = Nothing
         On Error GoTo error_handler
-        ReDim Lst_LowData(0 To CInt(LowCnt))
+        ReDim Lst_LowData(0 To LowCnt)
         LowDataCnt = 0
 
         objTYPE = Lst_Low(1)
 
-        For i = 1 To CInt(LowCnt)
-            If Not CInt(i Mod 2) = 1 Then
+        For i = 1 To LowCnt
+            If Not i Mod 2 = 1 Then
                 If Trim(Lst_Low(i)) = "10" Then
-                    SkipData = CInt(i)
+                    SkipData = i
                     Exit For
                 End If
             End If
         Next
 
-        For i = CInt(SkipData) To CInt(LowCnt) - 2
-            Lst_LowData(LowDataCnt) = Lst_Low(CInt(i))
+        For i = SkipData To LowCnt - 2
+            Lst_LowData(LowDataCnt) = Lst_Low(i)
             LowDataCnt = LowDataCnt + 1
         Next
 
