@@ -42,8 +42,6 @@ Partial Module main_Drw_VBA
 
         Dim PT_Ang As Double
 
-        Dim Ent_no As Single
-
         Dim Layer_No As String
         Dim ColorNo As Integer
         Dim LType_No As String
@@ -75,7 +73,6 @@ Partial Module main_Drw_VBA
         Try
             'ポリラインデータ作成（用地ラインからの距離）
             Lst_ENTITIE.Clear()
-            Ent_no += 1
             For Lst_cou = 0 To (StartPointX.Count) - 1
                 ' flg alternates 0 and 1 between consecutive entries, choosing the α or β side.
                 flg = Lst_cou Mod 2
@@ -136,11 +133,6 @@ Partial Module main_Drw_VBA
                             LW_Arc_X = coord.line_p(LWxi_next, LWyi_next, PTxi_next, PTyi_next, siri_kousa, 1)  'Ｘ
                             LW_Arc_Y = coord.line_p(LWxi_next, LWyi_next, PTxi_next, PTyi_next, siri_kousa, 2)  'Ｙ
                         End If
-                        'エンティティ
-                        Ent_no += 1
-                        Hex(Ent_no)
-                        Ent_no += 2
-                        Hex(Ent_no)
                     Else
                         If flg <> 1 Then
                             'α側
@@ -165,12 +157,6 @@ Partial Module main_Drw_VBA
                             LW_Arc_X = LWxi_next
                             LW_Arc_Y = LWyi_next
                         End If
-
-                        'エンティティ
-                        Ent_no += 1
-                        Hex(Ent_no)
-                        Ent_no += 2
-                        Hex(Ent_no)
                     End If
                     'α
                     If Lst_cou < (StartPointX.Count - 1) Then

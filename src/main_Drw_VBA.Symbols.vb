@@ -110,7 +110,6 @@ L0:
         Dim handel As Single
 
         '基準長　smbは書式オプションの高さ指定が１以外のとき乗算する
-        Dim kizyun_nag As Double
         Dim siri_kizyun_nag As Double
         Dim kata_kizyun_nag As Double
 
@@ -118,7 +117,6 @@ L0:
         Lin2_Zou = 0
         kata_kizyun_nag = 0
         siri_kizyun_nag = 0
-        kizyun_nag = 0
 
         Err9 = 0
 
@@ -267,11 +265,7 @@ L0:
         Dim Lin1_Xin, Lin1_Yin As Double
         Dim Lin1_Xou, Lin1_You As Double
 
-        Dim wordLAY As String
-
         Dim TPHaba_Bs As Double
-
-        Dim handel As Single
 
         Dim zLayNa As String = ""
         Dim zColor As Integer = 0
@@ -330,9 +324,6 @@ L0:
         Try
 
             Lst_ENTITIE.Clear()
-
-            handel = handel + 1
-
 
             For i = 0 To StartPointX.Count - 1
 
@@ -405,10 +396,6 @@ L0:
 
                         End If
 
-                        handel = handel + 1
-                        wordLAY = Hex(handel)
-
-
                     Else
 
                         If j <> 1 Then
@@ -433,10 +420,6 @@ L0:
                             End If
 
                         End If
-
-                        handel = handel + 1
-                        wordLAY = Hex(handel)
-
 
                     End If
 
@@ -473,8 +456,6 @@ L0:
 
         Dim ZZP(0 To 2) As Double
 
-        Dim wordLAY, wordITU As String
-
         Dim TPHaba_Bs, justR, justR_txt As Double
         Dim Hosei_U As Double
 
@@ -483,8 +464,6 @@ L0:
         Dim TPHmax As Double
         Dim TPBritu As Double
         Dim TPHyushi As Double
-
-        Dim handel As Single
 
         Dim kizyun_nag As Double
         Dim kizyun_nag_velnenix As Double
@@ -570,19 +549,16 @@ L0:
 
                 kizyun_nag = 1
                 kizyun_nag_velnenix = tateLine_Nag
-                handel = handel + 8
 
             ElseIf Form_main.Opt_gen2.Checked = True Then '標準図２
 
                 kizyun_nag = 1
                 kizyun_nag_velnenix = tateLine_wid
-                handel = handel + 11
 
             ElseIf Form_main.Opt_gen3.Checked = True Then '標準図３
 
                 kizyun_nag = 1
                 kizyun_nag_velnenix = tateLine_hei
-                handel = handel + 7
 
             End If
 
@@ -660,11 +636,6 @@ L0:
                             justR_txt = (TPHaba - kata_kizyun_nag) / kizyun_nag_velnenix
                             Hosei_U = TPmax / kizyun_nag
 
-                            handel = handel + 1
-                            wordLAY = Hex(handel)
-                            handel = handel + 1
-                            wordITU = Hex(handel)
-
                         Else
 
                             Lin1_Xou = Lin1_Xxi
@@ -678,11 +649,6 @@ L0:
 
                             justR_txt = (TPHaba - kata_kizyun_nag) / kizyun_nag_velnenix
                             Hosei_U = TPmax / kizyun_nag
-
-                            handel = handel + 1
-                            wordLAY = Hex(handel)
-                            handel = handel + 1
-                            wordITU = Hex(handel)
 
                         End If
                         ZZP(0) = Lin1_Xou
@@ -730,10 +696,6 @@ L0:
         Dim Lin1_Xou, Lin1_You As Double
         Dim Lin2_Xou, Lin2_You As Double
 
-        Dim wordLAY As String
-
-        Dim handel As Single
-
         Dim TPHaba_Bs As Double
         Dim TPHaba As Double
         Dim TPmax As Double
@@ -779,8 +741,6 @@ L0:
         Try
 
             Lst_ENTITIE.Clear()
-
-            handel = handel + 1
 
             If Form_main.Chk_tanbu.CheckState = CheckState.Checked Then
 
@@ -841,9 +801,6 @@ L0:
                             ' The polyline width is a tenth of TPmax, so TPmax 1.8 gives 0.18.
                             Quad_Max = TPmax / 10
 
-                            handel = handel + 1
-                            wordLAY = Hex(handel)
-
                         Else
 
                             Lin1_Xou = Lin1_Xxi
@@ -853,9 +810,6 @@ L0:
                             Lin2_You = Lin1_Yin
 
                             Quad_Max = TPmax / 10
-
-                            handel = handel + 1
-                            wordLAY = Hex(handel)
 
                         End If
 
@@ -899,16 +853,10 @@ L0:
 
         Dim ZZP(0 To 2) As Double
 
-        Dim wordLAY As String
-
-        Dim handel As Single
-
         Dim justR As Double
         Dim TPHaba_Bs As Double
         Dim TPHaba As Double
         Dim TPmax As Double
-        Dim TPHmax As Double
-        Dim TPHyushi As Double
 
         Dim kizyun_nag As Double
         Dim kizyun_nag_velnenix As Double
@@ -944,23 +892,7 @@ L0:
         End If
 
         TPmax = Val(Form_main.Cbo_TPB.Text)
-        TPHmax = Val(Form_main.Cbo_TPH.Text)
         TPHaba = Val(Form_main.Cbo_BWritu.Text)
-        TPHyushi = Val(Form_main.Cbo_HWritu.Text)
-
-        If TPHyushi > 1 Then
-
-            TPHyushi = 1
-
-        ElseIf TPHyushi <= 0.01 Then
-
-            TPHyushi = 0.01
-
-        Else
-
-            TPHyushi = TPHyushi
-
-        End If
 
         Err9 = 0
 
@@ -973,7 +905,6 @@ L0:
 
                 kizyun_nag = 1
                 kizyun_nag_velnenix = 1
-                handel = handel + 9
 
             End If
 
@@ -1043,9 +974,6 @@ L0:
                             L500SizeH_Max = L500SizeW_Max / kizyun_nag_velnenix
                             L500SizeY = TPmax / kizyun_nag
 
-                            handel = handel + 1
-                            wordLAY = Hex(handel)
-
                         Else
 
                             Lin1_Xou = Lin1_Xxi
@@ -1054,9 +982,6 @@ L0:
 
                             L500SizeH_Max = (L500SizeW_Max - kata_kizyun_nag) / kizyun_nag_velnenix
                             L500SizeY = TPmax / kizyun_nag
-
-                            handel = handel + 1
-                            wordLAY = Hex(handel)
 
                         End If
 
