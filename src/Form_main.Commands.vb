@@ -88,8 +88,7 @@ Partial Friend Class Form_main
 	''キャンセルボタン選択
 	Private Sub Cmd_Cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_Cancel.Click
 		Beep()
-		' A result of 1 is MsgBoxResult.Ok.
-		If MsgBox("「Auto_法面」を終了します、よろしいですか？", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "Auto_法面") = 1 Then
+		If MsgBox("「Auto_法面」を終了します、よろしいですか？", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "Auto_法面") = MsgBoxResult.Ok Then
 			Call out_ini()
 			' Settings are saved before the exit; Application.Exit closes the form as
 			' ApplicationExitCall, so the FormClosing prompt is not shown.
@@ -100,7 +99,7 @@ Partial Friend Class Form_main
 	''初期値に戻す
 	Private Sub Cmd_syoki_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cmd_syoki.Click
 		Beep()
-		If MsgBox("初期設定に戻します、よろしいですか？", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "Auto_法面") = 1 Then
+		If MsgBox("初期設定に戻します、よろしいですか？", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "Auto_法面") = MsgBoxResult.Ok Then
 			set_kihon()
 		End If
 	End Sub
@@ -114,7 +113,7 @@ Partial Friend Class Form_main
 		If eventArgs.CloseReason = CloseReason.UserClosing Then
 			Beep()
 			' Closing from the title bar skips out_ini, so the settings are not saved.
-			If MsgBox("「Auto_法面」を終了します現在の設定は保存されません、よろしいですか？", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "Auto_法面") <> 1 Then
+			If MsgBox("「Auto_法面」を終了します現在の設定は保存されません、よろしいですか？", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "Auto_法面") <> MsgBoxResult.Ok Then
 				Cancel = True
 			End If
 			eventArgs.Cancel = Cancel

@@ -306,8 +306,8 @@ END_Renamed:
         Exit Sub
 err_Renamed: 
         ' The message is shown with the Question style and only an OK button, so setErr2 receives
-        ' the OK result. Chr(13) breaks the message onto two lines.
-        Beep() : setErr2 = MsgBox("予期せぬエラーが発生しました、データ読込みを中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「setErr2」", MsgBoxStyle.Question, "エラーが発生しました")
+        ' the OK result. vbCr breaks the message onto two lines.
+        Beep() : setErr2 = MsgBox("予期せぬエラーが発生しました、データ読込みを中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「setErr2」", MsgBoxStyle.Question, "エラーが発生しました")
         If tsOpen IsNot Nothing Then tsOpen.Close()
     End Sub
 

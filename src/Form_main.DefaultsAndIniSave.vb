@@ -341,7 +341,7 @@ jErr1:
         Beep()
         ' setErr1 receives the MsgBox result, so a nonzero value means this save was abandoned
         ' partway and the file may hold only some keys.
-        setErr1 = MsgBox("予期せぬエラーが発生しました、データ保存を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「setErr1」", MsgBoxStyle.Question, "エラーが発生しました")
+        setErr1 = MsgBox("予期せぬエラーが発生しました、データ保存を中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「setErr1」", MsgBoxStyle.Question, "エラーが発生しました")
     End Sub
 
 End Class

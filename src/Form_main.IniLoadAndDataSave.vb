@@ -318,7 +318,7 @@ Err_Renamed:
         Beep()
         ' Only an OK button is shown, so the stored value is always the OK result. A nonzero
         ' setErr2 after the call means this message was shown.
-        setErr2 = CShort(MsgBox("予期せぬエラーが発生しました、データ読込みを中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「setErr2」", MsgBoxStyle.Question, "エラーが発生しました"))
+        setErr2 = CShort(MsgBox("予期せぬエラーが発生しました、データ読込みを中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「setErr2」", MsgBoxStyle.Question, "エラーが発生しました"))
         If buf1 IsNot Nothing Then buf1.Close()
 next_Renamed:
     End Sub
@@ -457,7 +457,7 @@ Err_Renamed:
         Beep()
         ' Only an OK button is shown, so setErr1 becomes the OK result. Nonzero means this message
         ' was shown.
-        setErr1 = CShort(MsgBox("予期せぬエラーが発生しました、データ保存を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「setErr1」", MsgBoxStyle.Question, "エラーが発生しました"))
+        setErr1 = CShort(MsgBox("予期せぬエラーが発生しました、データ保存を中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「setErr1」", MsgBoxStyle.Question, "エラーが発生しました"))
         ' The file is closed after the message. After a failed write the first close fails as well
         ' and only a second one releases the file, so errors are passed over from here on.
         On Error GoTo -1

@@ -224,8 +224,8 @@ Partial Friend Class Form_main
         Cbo_kataW.ImeMode = ImeMode.Off
         Cbo_siriW.ImeMode = ImeMode.Off
 
-        ' A CheckState of 1 is Checked. Indeterminate (2) is treated like unchecked.
-        If Chk_kataW.CheckState = 1 Then
+        ' Indeterminate is treated like unchecked.
+        If Chk_kataW.CheckState = CheckState.Checked Then
             Cbo_kataW.Enabled = True
             Cmd_kataW.Enabled = True
         Else
@@ -233,7 +233,7 @@ Partial Friend Class Form_main
             Cmd_kataW.Enabled = False
         End If
 
-        If Chk_siriW.CheckState = 1 Then
+        If Chk_siriW.CheckState = CheckState.Checked Then
             Cbo_siriW.Enabled = True
             Cmd_siriW.Enabled = True
         Else

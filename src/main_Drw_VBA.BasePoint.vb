@@ -203,10 +203,10 @@ Public Sub TP_GetDistAtPoint()
         ' The message names the toe line when Chk_jiri is checked, and the crest line otherwise.
         If Form_main.SwapEndsCheck.Checked = True Then
             Err7_1 = MsgBox("基点と法尻線との交点が見つかりません、データの取得を中断します。" + _
-            Chr(13) + "ご迷惑をおかけして申し訳ございません。エラー「7.1」", MsgBoxStyle.Question, "エラーが発生しました")
+            vbCr + "ご迷惑をおかけして申し訳ございません。エラー「7.1」", MsgBoxStyle.Question, "エラーが発生しました")
         Else
             Err7_1 = MsgBox("基点と法肩線との交点が見つかりません、データの取得を中断します。" + _
-            Chr(13) + "ご迷惑をおかけして申し訳ございません。エラー「7.1」", MsgBoxStyle.Question, "エラーが発生しました")
+            vbCr + "ご迷惑をおかけして申し訳ございません。エラー「7.1」", MsgBoxStyle.Question, "エラーが発生しました")
         End If
         Exit Sub
     End If
@@ -215,7 +215,7 @@ Exit Sub
 L0:
     Beep()
     Err7_1 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" + _
-    Chr(13) + "ご迷惑をおかけして申し訳ございません。エラー「7」", MsgBoxStyle.Question, "エラーが発生しました")
+    vbCr + "ご迷惑をおかけして申し訳ございません。エラー「7」", MsgBoxStyle.Question, "エラーが発生しました")
 End Sub
 
 Public Sub Plan_TPcal2_mai()
@@ -464,7 +464,7 @@ Public Sub Plan_TPcal2_mai()
 L1:
     Beep()
     Err6 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & _
-    Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「6」", MsgBoxStyle.Question, "エラーが発生しました")
+    vbCr & "ご迷惑をおかけして申し訳ございません。エラー「6」", MsgBoxStyle.Question, "エラーが発生しました")
     
 End Sub
 

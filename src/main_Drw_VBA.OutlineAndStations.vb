@@ -227,7 +227,7 @@ Partial Module main_Drw_VBA
             End If
         Catch ex As Exception
             Beep()
-            Err5 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「5」", vbQuestion, "エラーが発生しました")
+            Err5 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「5」", vbQuestion, "エラーが発生しました")
         End Try
     End Sub
     ''' <summary>
@@ -291,7 +291,7 @@ Partial Module main_Drw_VBA
         Exit Sub
 Error_:
         Beep()
-        Err5 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「5」", vbQuestion, "エラーが発生しました")
+        Err5 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「5」", vbQuestion, "エラーが発生しました")
     End Sub
     ''' <summary>
     ''' Places tick points along the top edge every half pitch and pairs each with a point offset
@@ -430,7 +430,7 @@ Error_:
             Next
         Catch ex As Exception
             Beep()
-            Err6 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「6」", vbQuestion, "エラーが発生しました")
+            Err6 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「6」", vbQuestion, "エラーが発生しました")
             Exit Sub
         End Try
     End Sub

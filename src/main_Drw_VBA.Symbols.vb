@@ -88,9 +88,9 @@ Partial Module main_Drw_VBA
 
 L0:
         Beep()
-        ' The style 32 + 0 is a question icon with only an OK button. MsgBox then returns OK (1),
+        ' The Question style shows only an OK button. MsgBox then returns OK (1),
         ' so Err8 is nonzero exactly when the read stopped on an error.
-        Err8 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「8」", 32 + 0, "エラーが発生しました")
+        Err8 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「8」", MsgBoxStyle.Question, "エラーが発生しました")
 
     End Sub
 
@@ -221,7 +221,7 @@ L0:
 
 L0:
         Beep()
-        Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", 32 + 0, "エラーが発生しました")
+        Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", MsgBoxStyle.Question, "エラーが発生しました")
 
     End Sub
 
@@ -432,7 +432,7 @@ L0:
         Catch ex As Exception
 
             Beep()
-            Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", 32 + 0, "エラーが発生しました")
+            Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", MsgBoxStyle.Question, "エラーが発生しました")
 
         End Try
 
@@ -677,7 +677,7 @@ L0:
         Catch ex As Exception
 
             Beep()
-            Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", 32 + 0, "エラーが発生しました")
+            Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", MsgBoxStyle.Question, "エラーが発生しました")
 
         End Try
 
@@ -831,7 +831,7 @@ L0:
         Catch ex As Exception
 
             Beep()
-            Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", 32 + 0, "エラーが発生しました")
+            Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", MsgBoxStyle.Question, "エラーが発生しました")
 
         End Try
 
@@ -1002,7 +1002,7 @@ L0:
         Catch ex As Exception
 
             Beep()
-            Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", 32 + 0, "エラーが発生しました")
+            Err9 = MsgBox("予期せぬエラーが発生しました、データ作成を中断します。" + vbCr + "ご迷惑をおかけして申し訳ございません。エラー「9」", MsgBoxStyle.Question, "エラーが発生しました")
 
         End Try
 

@@ -192,7 +192,7 @@ error_handler:
         Beep()
         ' MsgBox returns a nonzero value, so callers can check Err2 to see that the data was not
         ' read.
-        Err2 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「2」", MsgBoxStyle.Question, "エラーが発生しました")
+        Err2 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「2」", MsgBoxStyle.Question, "エラーが発生しました")
 
     End Sub
 
@@ -268,7 +268,7 @@ error_handler:
 
 error_handler:
         Beep()
-        Err2 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「2」", MsgBoxStyle.Question, "エラーが発生しました")
+        Err2 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「2」", MsgBoxStyle.Question, "エラーが発生しました")
 
     End Sub
 
@@ -313,7 +313,7 @@ error_handler:
 
 error_handler:
         Beep()
-        Err3 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「3」", MsgBoxStyle.Question, "エラーが発生しました")
+        Err3 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「3」", MsgBoxStyle.Question, "エラーが発生しました")
 
     End Sub
 
@@ -352,7 +352,7 @@ error_handler:
 
 error_handler:
         Beep()
-        Err3 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & Chr(13) & "ご迷惑をおかけして申し訳ございません。エラー「3」", MsgBoxStyle.Question, "エラーが発生しました")
+        Err3 = MsgBox("予期せぬエラーが発生しました、データの取得を中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「3」", MsgBoxStyle.Question, "エラーが発生しました")
 
     End Sub
 
