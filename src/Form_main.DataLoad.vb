@@ -11,9 +11,9 @@ Partial Friend Class Form_main
     Public Sub Data_Load()
         ' Reset so the value left by an earlier failed load does not carry over.
         setErr2 = 0
-        ' Any runtime error from here on jumps to err_Renamed. Controls already set by earlier
+        ' Any runtime error from here on jumps to ErrHandler. Controls already set by earlier
         ' lines keep their new values, so a failed load can leave the form partly updated.
-        On Error GoTo err_Renamed
+        On Error GoTo ErrHandler
         With CommonDialog1Open
             .CheckFileExists = True
             .CheckPathExists = True
@@ -29,13 +29,13 @@ Partial Friend Class Form_main
         ' time and need Option Strict Off.
         Dim fsoOpen, tsOpen As Object
         Dim FilePath As String : FilePath = CommonDialog1Open.FileName
-        If FilePath = "" Then GoTo END_Renamed
+        If FilePath = "" Then GoTo Finish
         fsoOpen = CreateObject("Scripting.FileSystemObject")
 
         ' The file can disappear between the dialog closing and this check. That case ends quietly
-        ' through END_Renamed, with no message.
+        ' through Finish, with no message.
         If fsoOpen.FileExists(FilePath) = False Then
-            GoTo END_Renamed
+            GoTo Finish
         End If
         ' With only the path given, the file opens for reading in the default ANSI format. Lines
         ' saved in Unicode would not match the "Axx;" prefixes.
@@ -295,16 +295,16 @@ Partial Friend Class Form_main
                 SleepMilliseconds = Math.Min(Val(words), Integer.MaxValue)
             End If
         End While
-        ' Reached only on a full read. The error path goes straight to err_Renamed, which closes
+        ' Reached only on a full read. The error path goes straight to ErrHandler, which closes
         ' the file after its message.
         tsOpen.Close()
         fsoOpen = Nothing
         tsOpen = Nothing
 ' Reached after a normal read, and also when the path is empty or the file is missing.
-END_Renamed: 
+Finish: 
         FilePath = ""
         Exit Sub
-err_Renamed: 
+ErrHandler: 
         ' The message is shown with the Question style and only an OK button, so setErr2 receives
         ' the OK result. vbCr breaks the message onto two lines.
         Beep() : setErr2 = MsgBox("予期せぬエラーが発生しました、データ読込みを中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「setErr2」", MsgBoxStyle.Question, "エラーが発生しました")

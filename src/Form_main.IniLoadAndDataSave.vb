@@ -6,9 +6,9 @@ Partial Friend Class Form_main
     ' ------------------------------------------------------------------------------------------------------------------------
     Sub set_ini()
         setErr2 = 0
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrHandler
 
-        Dim n, buf1 As Object
+        Dim fsObj, buf1 As Object
         ' Loading always reads slope.ini beside the executable. Files written by Data_Save have
         ' the .velnenix extension and a user-chosen path, so they are not read here unless one is
         ' copied to this name.
@@ -16,15 +16,15 @@ Partial Friend Class Form_main
         Dim str3, str4 As String
 
         ' オブジェクト生成
-        n = CreateObject("Scripting.FileSystemObject")
+        fsObj = CreateObject("Scripting.FileSystemObject")
         ' ファイルの存在チェック
-        If Not n.FileExists(str1) Then
+        If Not fsObj.FileExists(str1) Then
             ' A missing file is not an error: the form keeps its current values, no message is
             ' shown and setErr2 stays 0.
-            GoTo next_Renamed
+            GoTo Finish
         End If
         '読み込みファイルオープン  
-        buf1 = n.openTextFile(str1)
+        buf1 = fsObj.openTextFile(str1)
         '最後の行まで繰り返す  
         Do Until buf1.AtEndOfStream
             '一行を文字列として読み込む  
@@ -310,24 +310,24 @@ Partial Friend Class Form_main
         'ファイルクローズ  
         buf1.Close()
         'オブジェクト破棄。  
-        n = Nothing
+        fsObj = Nothing
         buf1 = Nothing  'バッファクリア
         ' Exit Sub keeps the normal path from falling into the error handler below.
         Exit Sub        'サブルーチンを抜ける。
-Err_Renamed:
+ErrHandler:
         Beep()
         ' Only an OK button is shown, so the stored value is always the OK result. A nonzero
         ' setErr2 after the call means this message was shown.
         setErr2 = CShort(MsgBox("予期せぬエラーが発生しました、データ読込みを中断します。" & vbCr & "ご迷惑をおかけして申し訳ございません。エラー「setErr2」", MsgBoxStyle.Question, "エラーが発生しました"))
         If buf1 IsNot Nothing Then buf1.Close()
-next_Renamed:
+Finish:
     End Sub
     ' ------------------------------------------------------------------------------------------------------------------------
     ' データをファイルに保存のサブルーチン
     ' ------------------------------------------------------------------------------------------------------------------------
     Private Sub Data_Save()
         setErr1 = 0
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrHandler
 
         With CommonDialog1Save
             '「ファイルが既に存在します。上書きしますか？」というメッセージボックスを表示する
@@ -351,13 +351,13 @@ next_Renamed:
         If IFILES = "False" Then
             Exit Sub
         End If
-        ' From here on a failure still jumps to Err_Renamed, which shows the message and closes
+        ' From here on a failure still jumps to ErrHandler, which shows the message and closes
         ' the file; the file then holds only the lines written before the failure.
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrHandler
 
         ' Writes one "key;value" line per option, e.g. "A11;1" or "A31;" followed by the combo box
         ' text. File number 1 must not already be open elsewhere, or FileOpen fails and
-        ' Err_Renamed shows the message.
+        ' ErrHandler shows the message.
         FileOpen(1, IFILES, OpenMode.Output) ' 出力ファイルオープン
         ' If no option in the group is checked, no A01 line is written. When such a file is read,
         ' the control is left as it was.
@@ -448,12 +448,12 @@ next_Renamed:
         ' A44 is written here, but set_ini has no branch for it.
         PrintLine(1, "A44;" & Combo_Ti.Text)
 ' Reached after the last line is written.
-next_Renamed:
+Finish:
         FileClose(1)
         IFILES = ""
         ' Exit Sub keeps the normal path from falling into the error message below.
         Exit Sub
-Err_Renamed:
+ErrHandler:
         Beep()
         ' Only an OK button is shown, so setErr1 becomes the OK result. Nonzero means this message
         ' was shown.
