@@ -200,7 +200,7 @@ Public Sub TP_GetDistAtPoint()
         Exit Sub
     Else
         Beep()
-        ' The message names the toe line when Chk_jiri is checked, and the crest line otherwise.
+        ' The message names the toe line when SwapEndsCheck is checked, and the crest line otherwise.
         If Form_main.SwapEndsCheck.Checked = True Then
             Err7_1 = MsgBox("基点と法尻線との交点が見つかりません、データの取得を中断します。" + _
             vbCr + "ご迷惑をおかけして申し訳ございません。エラー「7.1」", MsgBoxStyle.Question, "エラーが発生しました")
@@ -275,13 +275,13 @@ Public Sub Plan_TPcal2_mai()
         Dim RR As Double
         If TpPointTypeList.Item(i) = "ARC" Then
             RR = TpPointDistanceList.Item(i)
-            Dim O As Double
+            Dim Arc_R As Double
             Dim DD_ As Double '円弧の弦原点からの距離
             Dim Arc_Dir As Int32 '弦上の空間移動方向
             Dim Plus_Or_Minus As Double '弦上の空間移動方向
             
-            O = coord.Arc_CV_R(RR, TPPtX, TPPtY, TPPt2X, TPPt2Y)
-            DD_ = coord.Arc_dist(O, TPPtX, TPPtY, TPPt2X, TPPt2Y, RR)
+            Arc_R = coord.Arc_CV_R(RR, TPPtX, TPPtY, TPPt2X, TPPt2Y)
+            DD_ = coord.Arc_dist(Arc_R, TPPtX, TPPtY, TPPt2X, TPPt2Y, RR)
             
             ' A NaN arc length skips the segment without moving Npt, so it counts as zero length.
             If Not Double.IsNaN(DD_) Then
@@ -315,9 +315,9 @@ Public Sub Plan_TPcal2_mai()
                 End If
                 
                 Do Until Npt > kihon_
-                    TpCurrentX = coord.arc_p2(TPPtX, TPPtY, TPPt2X, TPPt2Y, O, Plus_Or_Minus, (kihon_ - Npt) * Arc_Dir, RR, 1)
-                    TpCurrentY = coord.arc_p2(TPPtX, TPPtY, TPPt2X, TPPt2Y, O, Plus_Or_Minus, (kihon_ - Npt) * Arc_Dir, RR, 2)
-                    TpCurrentAngle = coord.arc_p2(TPPtX, TPPtY, TPPt2X, TPPt2Y, O, Plus_Or_Minus, (kihon_ - Npt) * Arc_Dir, RR, 3)
+                    TpCurrentX = coord.arc_p2(TPPtX, TPPtY, TPPt2X, TPPt2Y, Arc_R, Plus_Or_Minus, (kihon_ - Npt) * Arc_Dir, RR, 1)
+                    TpCurrentY = coord.arc_p2(TPPtX, TPPtY, TPPt2X, TPPt2Y, Arc_R, Plus_Or_Minus, (kihon_ - Npt) * Arc_Dir, RR, 2)
+                    TpCurrentAngle = coord.arc_p2(TPPtX, TPPtY, TPPt2X, TPPt2Y, Arc_R, Plus_Or_Minus, (kihon_ - Npt) * Arc_Dir, RR, 3)
                     LwCurrentX = Math.Cos(TpCurrentAngle) * Bwd_half + TpCurrentX
                     LwCurrentY = Math.Sin(TpCurrentAngle) * Bwd_half + TpCurrentY
                     ' With Chk_Dire checked, the lower point is a fixed offset by Dire_dx/Dire_dy

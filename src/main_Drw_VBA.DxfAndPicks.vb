@@ -809,11 +809,11 @@ ErrLine:
         ' count check below asks whether to go on.
         Dim Objinf(Code * 2 + 1) As Double        '配列宣言（ 入力最大数 * 2 + 2 ）
 
-        Dim chng As String = ""         ' 座標値再セット識別
-        Dim StX As Integer = 0
-        Dim Viw As String = "ByLayer"   ' 色名
-        Dim LyrNAME As String = ""   ' レイヤー名
-        Dim Wval As Double = 1
+        Dim zLayNa As String = ""
+        Dim zColor As Integer = 0
+        Dim zLType As String = "ByLayer"
+        Dim zLwei As String = ""
+        Dim zScale As Double = 1
 
         cancel1 = 0
         Err1 = 0
@@ -874,7 +874,7 @@ ErrLine:
                 ' single point is enough to reach LwPlinePlot.
                 ReDim Preserve Objinf(Pcnt - 1)
 
-                PolyObj = LwPlinePlot(Objinf, chng, StX, Viw, LyrNAME, Wval, False, 1)
+                PolyObj = LwPlinePlot(Objinf, zLayNa, zColor, zLType, zLwei, zScale, False, 1)
             Else                '座標入力されていない場合
                 ' No point was picked, so PolyObj is left as it came in and cancel1 = 1 tells the
                 ' caller.
@@ -889,31 +889,21 @@ ErrLine:
     End Sub
     '***************************************************************************
     '   直交座標の中間タートル配置を求める  オリジナル_三角ＺＣＡＤ堤防データ作成サブ
-    '   ( T_X1, T_Y1 ) - ( T_X2, T_Y2 )
-    '   ( LX_1, LY_1 ) - ( LX_2, LY_2 )
+    '   ( Tx1, Ty1 ) - ( Tx2, Ty2 )
+    '   ( Lx1, Ly1 ) - ( Lx2, Ly2 )
     '   2019_11_08 Ｖ3.0
     '***************************************************************************
     Private Function NoriL(
-      ByVal T_X1 As Double, ByVal T_Y1 As Double,
-      ByVal T_X2 As Double, ByVal T_Y2 As Double,
-      ByVal LX_1 As Double, ByVal LY_1 As Double,
-      ByVal LX_2 As Double, ByVal LY_2 As Double,
-      ByVal D As Double, ByVal Type As String) As Double
-        ' Returns the straight distance from (T_X1, T_Y1) to the chosen point on L1-L2, or 0 when
+      ByVal Tx1 As Double, ByVal Ty1 As Double,
+      ByVal Tx2 As Double, ByVal Ty2 As Double,
+      ByVal Lx1 As Double, ByVal Ly1 As Double,
+      ByVal Lx2 As Double, ByVal Ly2 As Double,
+      ByVal Rnum As Double, ByVal Type As String) As Double
+        ' Returns the straight distance from (Tx1, Ty1) to the chosen point on L1-L2, or 0 when
         ' that point falls outside it. The point itself is left in LwIntersectX/Y even when 0 is
         ' returned. Any error jumps to the empty ErrLine, so the function then returns 0 and
         ' LwIntersectX/Y keep whatever was set before the error.
         On Error GoTo ErrLine
-        Dim Tx1 As Double = T_X1
-        Dim Ty1 As Double = T_Y1
-        Dim Tx2 As Double = T_X2
-        Dim Ty2 As Double = T_Y2
-
-        Dim Lx1 As Double = LX_1
-        Dim Ly1 As Double = LY_1
-        Dim Lx2 As Double = LX_2
-        Dim Ly2 As Double = LY_2
-        Dim Rnum As Double = D
 
         '―――――戻り値―――――――――――――――
 
@@ -981,7 +971,7 @@ ErrLine:
                 Dist2 = Dist4
                 Dist3 = Dist5
             Else
-                ' When neither candidate lies between the ends, the sign of D decides: above zero
+                ' When neither candidate lies between the ends, the sign of Rnum decides: above zero
                 ' takes the first candidate, zero or below takes the second.
                 If Rnum > 0 Then
                     LwIntersectX = LwIntersectX

@@ -84,11 +84,11 @@ Partial Module main_Drw_VBA
             Dim LWPass3_flg As Boolean = False
             Dim kikei_S As Integer = 0
 
-            Dim epsion As Double = 0.000001
+            Dim epsilon As Double = 0.000001
 
             ' 2π rounded to 8 places, so it matches the angles below, which are rounded the same
             ' way.
-            Dim myPI As Double = System.Math.Round(2.0 * Math.PI, 8, MidpointRounding.AwayFromZero)
+            Dim twoPI As Double = System.Math.Round(2.0 * Math.PI, 8, MidpointRounding.AwayFromZero)
             Dim fuxyn As Double
             Dim TP_NorAngS As Double
             Dim LW_AngS As Double
@@ -201,7 +201,7 @@ Partial Module main_Drw_VBA
                                 TP_NorAngS = System.Math.Round((coord.line_Angl(0, 0, LwaxX2, LwaxY2) * π / 180), 8, MidpointRounding.AwayFromZero)
                                 ' An end angle of exactly 0 is read as a full turn (2π), so the
                                 ' range test is never empty.
-                                If TP_NorAngS = 0 Then TP_NorAngS = myPI
+                                If TP_NorAngS = 0 Then TP_NorAngS = twoPI
 
                                 aw = coord.ChgAxis(LwIntersectX, LwIntersectY, TP_OX, TP_OY, fuxyn, 1)
                                 bw = coord.ChgAxis(LwIntersectX, LwIntersectY, TP_OX, TP_OY, fuxyn, 2)
@@ -211,11 +211,11 @@ Partial Module main_Drw_VBA
 
                                 ' Angles within 1e-6 of 0 or of 2π are snapped to 0, so a point at
                                 ' the arc's start end counts as on the arc.
-                                If LW_AngS < epsion Then
+                                If LW_AngS < epsilon Then
                                     LW_AngS = 0
                                 End If
 
-                                If System.Math.Abs(LW_AngS - myPI) < epsion Then
+                                If System.Math.Abs(LW_AngS - twoPI) < epsilon Then
                                     LW_AngS = 0
                                 End If
 
@@ -224,11 +224,11 @@ Partial Module main_Drw_VBA
 
                                 LW_AngE = System.Math.Round(coord.line_Angl(0, 0, aw, bw) * π / 180, 8, MidpointRounding.AwayFromZero)
 
-                                If LW_AngE < epsion Then
+                                If LW_AngE < epsilon Then
                                     LW_AngE = 0
                                 End If
 
-                                If System.Math.Abs(LW_AngE - myPI) < epsion Then
+                                If System.Math.Abs(LW_AngE - twoPI) < epsilon Then
                                     LW_AngE = 0
                                 End If
 
@@ -625,9 +625,9 @@ Partial Module main_Drw_VBA
         Dim A_Y3 As Double
         Dim A_R As Double
         Dim epsilon As Double
-        Dim myPI As Double
+        Dim twoPI As Double
         epsilon = 0.000001
-        myPI = System.Math.Round(2.0 * Math.PI, 8, MidpointRounding.AwayFromZero)
+        twoPI = System.Math.Round(2.0 * Math.PI, 8, MidpointRounding.AwayFromZero)
         Norikata_arc_Cross_pt_Count = 0
         Dim XX2 As Double
         Dim YY2 As Double
@@ -736,7 +736,7 @@ Partial Module main_Drw_VBA
                     Starc1_noru = 0
                 End If
 
-                If System.Math.Abs(Starc1_noru - myPI) < epsilon Then
+                If System.Math.Abs(Starc1_noru - twoPI) < epsilon Then
                     Starc1_noru = 0
                 End If
 
@@ -744,7 +744,7 @@ Partial Module main_Drw_VBA
                     Endarc1_noru = 0
                 End If
 
-                If System.Math.Abs(Endarc1_noru - myPI) < epsilon Then
+                If System.Math.Abs(Endarc1_noru - twoPI) < epsilon Then
                     Endarc1_noru = 0
                 End If
 
