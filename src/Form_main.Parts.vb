@@ -612,7 +612,7 @@ Partial Friend Class Form_main
 
             Else
 
-                ' For the sidewalk type, TPB is never offered in this mode.
+                ' For the 崩土 type, TPB is never offered in this mode.
                 If Opt_Houdo1.Checked = True Then
                     Cbo_TPB.Enabled = False
                     Cmd_TPB.Enabled = False
@@ -640,7 +640,7 @@ Partial Friend Class Form_main
     End Sub
     Private Sub Opt_habakotei_CheckedChanged(eventSender As Object, eventArgs As EventArgs) Handles Opt_habakotei.CheckedChanged
         If eventSender.checked Then
-            ' The fixed-width mode uses the H ratio instead of TPH. The sidewalk type below is the
+            ' The fixed-width mode uses the H ratio instead of TPH. The 崩土 type below is the
             ' exception and keeps TPH.
             If Opt_bunkatu.Checked = True And Opt_keikaku.Checked = True Then '計画時及び分割時
 
@@ -703,7 +703,7 @@ Partial Friend Class Form_main
             Cmd_TPB.Enabled = False
             Lbl_TPB.Enabled = False
 
-            ' The sidewalk type keeps TPH and hides both ratios. Every other type uses the H and B
+            ' The 崩土 type keeps TPH and hides both ratios. Every other type uses the H and B
             ' ratios instead.
             If Opt_Houdo1.Checked = True Then
 

@@ -332,7 +332,7 @@ L0:
                 j = i Mod 2
 
 
-                ' With Chk_jiri checked, start and bottom points swap, so trims and lengths are
+                ' With SwapEndsCheck checked, start and bottom points swap, so trims and lengths are
                 ' measured from the bottom edge.
                 If Form_main.SwapEndsCheck.CheckState = CheckState.Unchecked Then
 
