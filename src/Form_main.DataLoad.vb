@@ -1,5 +1,3 @@
-Imports System.Text.RegularExpressions '正規表現 2019/05/23
-
 Partial Friend Class Form_main
 	Inherits System.Windows.Forms.Form
 
@@ -16,7 +14,6 @@ Partial Friend Class Form_main
         On Error GoTo ErrHandler
         With CommonDialog1Open
             .CheckFileExists = True
-            .CheckPathExists = True
             .CheckPathExists = True
             .ShowReadOnly = False
             .Filter = "設定データ(*.velnenix)|*.velnenix" 'ﾌｨﾙﾀ

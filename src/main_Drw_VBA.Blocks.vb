@@ -137,7 +137,6 @@ Partial Module main_Drw_VBA
                 .LineWeight = LineWeight_v
                 .Linetype = Linetype_v
                 .LinetypeScale = LinetypeScale_v
-                .Layer = "0"
             End With
             ptl1(0) = 0.4 : ptl1(1) = -0.1 : ptl1(2) = 0 :
             ptl2(0) = 0.4 : ptl2(1) = 0.1 : ptl2(2) = 0
@@ -201,7 +200,6 @@ Partial Module main_Drw_VBA
             ptl2(0) = 1 : ptl2(1) = 0 : ptl2(2) = 0
             With blk.AddLine(ptl1, ptl2)
                 .Layer = "0"
-                .Layer = "0"
                 .Color = color_v
                 .LineWeight = LineWeight_v
                 .Linetype = Linetype_v
@@ -212,7 +210,6 @@ Partial Module main_Drw_VBA
             ptl2(0) = 1 : ptl2(1) = 0 : ptl2(2) = 0
             With blk.AddLine(ptl1, ptl2)
                 .Layer = "0"
-                .Layer = "0"
                 .Color = color_v
                 .LineWeight = LineWeight_v
                 .Linetype = Linetype_v
@@ -221,7 +218,6 @@ Partial Module main_Drw_VBA
             ptl1(0) = 0 : ptl1(1) = 0.05 : ptl1(2) = 0 :
             ptl2(0) = 1 : ptl2(1) = 0 : ptl2(2) = 0
             With blk.AddLine(ptl1, ptl2)
-                .Layer = "0"
                 .Layer = "0"
                 .Color = color_v
                 .LineWeight = LineWeight_v

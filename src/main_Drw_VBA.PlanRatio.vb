@@ -1,6 +1,3 @@
-Imports System.Drawing.Drawing2D
-Imports System.Drawing.Printing
-Imports System.Collections.Generic
 Imports System.Math
 
 Partial Module main_Drw_VBA
