@@ -207,7 +207,7 @@ Partial Class Form_main
 
         ' The settings file always sits in the program's own folder, not in a per-user folder.
         fileName = My.Application.Info.DirectoryPath & "\" & "slope.ini"
-        fsObj = CreateObject("scripting.FileSystemobject", "")
+        fsObj = CreateObject("Scripting.FileSystemObject", "")
         ' Any old file is removed, so the saved file holds only the keys written below.
         If fsObj.FileExists(fileName) Then
             fsObj.deletefile(fileName)

@@ -705,7 +705,7 @@ Partial Module main_Drw_VBA
     '   2019_10_23　α６
     '***************************************************************************
     Public Sub WriteDxfFile()
-        Dim i As Object
+        Dim fsObj As Object
         Dim cnt As Integer
         Dim fileflg As Boolean = False
         ' Err10 is reset here and set to the message box result on error, so a nonzero value after
@@ -721,14 +721,14 @@ Partial Module main_Drw_VBA
 
         ' The old file is deleted before anything is written, so a failure after this point leaves
         ' an empty or partial file rather than the previous one.
-        i = CreateObject("scripting.FileSystemobject", "")
+        fsObj = CreateObject("Scripting.FileSystemObject", "")
         ' ファイルがあれば消す
-        If i.FileExists(strFileName) = True Then
-            i.deletefile(strFileName)
+        If fsObj.FileExists(strFileName) = True Then
+            fsObj.deletefile(strFileName)
         End If
         ' DXF空作成
-        i.CreateTextFile(strFileName, False).Close
-        i = Nothing
+        fsObj.CreateTextFile(strFileName, False).Close
+        fsObj = Nothing
 
         ' DXF書き込み用のファイルオープン
         FileOpen(1, strFileName, OpenMode.Output)      ' FileOpen番号:1
