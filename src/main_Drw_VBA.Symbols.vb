@@ -697,7 +697,7 @@ L0:
         Dim Lin2_Xou, Lin2_You As Double
 
         Dim TPHaba_Bs As Double
-        Dim TPHaba As Double
+        Dim TPBritu As Double
         Dim TPmax As Double
         Dim Quad_Max As Double
 
@@ -733,8 +733,7 @@ L0:
         End If
 
         TPmax = Val(Form_main.Cbo_TPB.Text)
-        ' TPHaba holds the width ratio from Cbo_BWritu in this routine, not a length.
-        TPHaba = Val(Form_main.Cbo_BWritu.Text)
+        TPBritu = Val(Form_main.Cbo_BWritu.Text)
 
         Err9 = 0
 
@@ -784,7 +783,7 @@ L0:
 
                         ' In ratio mode, width follows each row's trimmed length. A length of 10
                         ' with trims 0.5 each and ratio 0.2 gives TPmax = 1.8.
-                        TPmax = ((TPHaba_Bs - (kata_kizyun_nag + siri_kizyun_nag)) * TPHaba)
+                        TPmax = ((TPHaba_Bs - (kata_kizyun_nag + siri_kizyun_nag)) * TPBritu)
 
                     End If
 
@@ -855,7 +854,7 @@ L0:
 
         Dim justR As Double
         Dim TPHaba_Bs As Double
-        Dim TPHaba As Double
+        Dim TPBritu As Double
         Dim TPmax As Double
 
         Dim kizyun_nag As Double
@@ -892,7 +891,7 @@ L0:
         End If
 
         TPmax = Val(Form_main.Cbo_TPB.Text)
-        TPHaba = Val(Form_main.Cbo_BWritu.Text)
+        TPBritu = Val(Form_main.Cbo_BWritu.Text)
 
         Err9 = 0
 
@@ -953,7 +952,7 @@ L0:
 
                     ElseIf Form_main.Opt_hiritu.Checked = True Then
 
-                        TPmax = ((TPHaba_Bs - (kata_kizyun_nag + siri_kizyun_nag)) * TPHaba)
+                        TPmax = ((TPHaba_Bs - (kata_kizyun_nag + siri_kizyun_nag)) * TPBritu)
                         L500SizeW_Max = TPHaba_Bs - (kata_kizyun_nag + siri_kizyun_nag)
 
                     End If
