@@ -337,15 +337,12 @@ Partial Friend Class Form_main
 
 			''基本勾配（ｉリスト三角形）拡張
 			If Opt_keikaku.Checked And Opt_hiritu.Checked Then
-				'５
 				Call Plan_TPcal2()
 				If Chk_BasePt.Checked And Err6 = 0 Then
-					'５－２
 					Call Plan_TPcal2_mai()
 				End If
 			Else
 
-				'５
 				Call Plan_TPcal_VBA()
 			End If
 
@@ -499,15 +496,12 @@ Partial Friend Class Form_main
 
 			''基本勾配（ｉリスト三角形）拡張
 			If Opt_keikaku.Checked And Opt_hiritu.Checked Then
-				'５
 				Call Plan_TPcal2()
 				If Chk_BasePt.Checked And Err6 = 0 Then
-					'５－２
 					Call Plan_TPcal2_mai()
 				End If
 			Else
 
-				'５
 				Call Plan_TPcal_VBA()
 			End If
 
