@@ -304,9 +304,6 @@ Error_:
         Dim pt_a As Double
         Dim Dire As Double
 
-        ' This runs outside the Try, so a failure here is not reported through Err6.
-        MyGetWcsMatrix()
-
         Err6 = 0
         Try
             SumL1 = 0.0#
